@@ -644,12 +644,12 @@ Public Class CLMManageObject
             Dim h As Integer = jsonDataContent("H").ToString
 
             Dim cssURL As String = Nothing
-            If jsonDataContent.Contains("URL") Then
+            If jsonDataContent.ContainsKey("URL") Then
                 cssURL = jsonDataContent("URL").ToString
             End If
 
             Dim openNewPage As Boolean = False
-            If jsonDataContent.Contains("OpenNewPage") Then
+            If jsonDataContent.ContainsKey("OpenNewPage") Then
                 openNewPage = CBool(jsonDataContent("OpenNewPage").ToString)
             End If
 
