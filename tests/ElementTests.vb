@@ -8,13 +8,10 @@ Public Class ElementTests
 
     ' Loads a property bag followed by another string, which must still be the next one read.
     Private Sub LoadBag(json As String)
-        Dim path = IO.Path.GetTempFileName()
-        Dim fio As New KernFileIO.KernFileIO
-        fio.OpenWrite(path)
-        fio.WriteString(json)
-        fio.WriteString("next")
-        fio.Close()
-        fio.OpenRead(path)
+        Dim fio = Written(Sub(f)
+                              f.WriteString(json)
+                              f.WriteString("next")
+                          End Sub)
         element.LoadPropertyBag(fio)
         Dim rest As String = ""
         fio.LoadStringW(rest)

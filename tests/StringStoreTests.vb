@@ -28,16 +28,9 @@ Public Class StringStoreTests
         Dim exact4096 = New String("x"c, 4096)
         Dim saved As New TextElement
         saved.Values.AddRange({long10000, exact4096, "", "short"})
-        Dim path = IO.Path.GetTempFileName()
-
-        Dim fio As New KernFileIO.KernFileIO
-        fio.OpenWrite(path)
-        saved.Save(fio)
-        fio.Close()
-
         Dim loaded As New TextElement
         loaded.Values.AddRange({"?", "?", "?", "?"})
-        fio.OpenRead(path)
+        Dim fio = Written(Sub(f) saved.Save(f))
         loaded.Load(fio)
         fio.Close()
 
@@ -49,21 +42,7 @@ Public Class StringStoreTests
     Public Sub OnlyExactly4096CharactersGoOutPlain()
         Dim element As New TextElement
         element.Values.AddRange({New String("a"c, 10000), New String("b"c, 4096), "", New String("c"c, 4097)})
-        Dim path = IO.Path.GetTempFileName()
-        Dim fio As New KernFileIO.KernFileIO
-        fio.OpenWrite(path)
-        element.Save(fio)
-        fio.Close()
-
-        Dim lengths As New List(Of String)
-        Dim piece As String = ""
-        fio.OpenRead(path)
-        For i = 1 To 12
-            fio.LoadStringW(piece)
-            lengths.Add(If(piece.StartsWith("#"), piece, piece.Length.ToString))
-        Next
-        Assert.Throws(Of EndOfStreamException)(Sub() fio.LoadStringW(piece))
-        fio.Close()
+        Dim lengths = Exported(Sub(fio) element.Save(fio)).Select(Function(piece) If(piece.StartsWith("#"), piece, piece.Length.ToString))
 
         Assert.Equal({"#begin#", "4096", "4096", "1808", "#end#", "4096", "#begin#", "#end#", "#begin#", "4096", "1", "#end#"}, lengths)
     End Sub
