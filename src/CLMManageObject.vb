@@ -515,7 +515,7 @@ Public Class CLMManageObject
         Dim cssValue As String
 
         For i = 0 To lstProperties.Length - 2
-            Dim tmp = lstProperties(i).Split(":")
+            Dim tmp = lstProperties(i).Split({":"c}, 2)
             cssName = tmp(0)
             cssValue = tmp(1)
 
@@ -555,7 +555,7 @@ Public Class CLMManageObject
         Dim cssValue As String
 
         For i = 0 To lstProperties.Length - 2
-            Dim tmp = lstProperties(i).Split(":")
+            Dim tmp = lstProperties(i).Split({":"c}, 2)
             cssName = tmp(0)
             cssValue = tmp(1)
             If (Not cssOption = cssName) Then

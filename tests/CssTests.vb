@@ -22,14 +22,15 @@ Public Class CssTests
         Assert.Equal({"left"}, map.Keys)
         map = New Dictionary(Of String, String) From {{"color", "blue"}, {"width", Nothing}}
         Assert.Equal(".own{color:blue;top:5px;}", element.updateStrCSSObj("x{color:red;top:5px;} y{z:1;}", map, ".own"))
-        Assert.Equal("#name{top:5px;}", element.updateStrCSSObj("x{top:5px;tail}", New Dictionary(Of String, String), ""))
+        Assert.Equal("#name{b:url(http://a);}", element.updateStrCSSObj("x{b:url(http://a);tail}", New Dictionary(Of String, String), ""))
     End Sub
 
     <Fact>
     Public Sub ReadsTheFirstExactlyMatchingValue()
-        Dim css = "#a{ top:9px;top:5px;top:6px;left:2px;}"
+        Dim css = "#a{ top:9px;top:5px;top:6px;b:url(http://a);}"
         Assert.Equal("5px", element.getCSSValFromStrCSSObj(css, "top"))
         Assert.Equal("9px", element.getCSSValFromStrCSSObj(css, " top"))
+        Assert.Equal("url(http://a)", element.getCSSValFromStrCSSObj(css, "b"))
         Assert.Null(element.getCSSValFromStrCSSObj(css, "right"))
     End Sub
 End Class
