@@ -36,26 +36,24 @@ Public Class CLMManageObject
     ''' becomes just #begin# and #end#.
     ''' </summary>
     Protected Overridable Sub WriteString(ByRef fio As KernFileIO.KernFileIO, value As String)
-        Dim strfrg As String = ""
-        Dim nfrg As Integer = 4096
+        Dim chunkSize As Integer = 4096
 
-        If value.Count = nfrg Then
+        If value.Count = chunkSize Then
             fio.WriteString(value)
             Return
         End If
 
         fio.WriteString("#begin#")
-        Dim nj As Integer = 0
-        While nj < value.Count
-            Dim njnext As Integer
-            If nj + nfrg > value.Count Then
-                njnext = value.Count - nj
+        Dim pos As Integer = 0
+        While pos < value.Count
+            Dim chunkLength As Integer
+            If pos + chunkSize > value.Count Then
+                chunkLength = value.Count - pos
             Else
-                njnext = nfrg
+                chunkLength = chunkSize
             End If
-            strfrg = value.Substring(nj, njnext)
-            fio.WriteString(strfrg)
-            nj += nfrg
+            fio.WriteString(value.Substring(pos, chunkLength))
+            pos += chunkSize
         End While
 
         fio.WriteString("#end#")
@@ -67,17 +65,17 @@ Public Class CLMManageObject
     ''' "".
     ''' </summary>
     Protected Overridable Function ReadString(ByRef fio As KernFileIO.KernFileIO) As String
-        Dim strfrg As String = ""
-        fio.LoadStringW(strfrg)
-        If strfrg <> "#begin#" Then
-            Return strfrg
+        Dim chunk As String = ""
+        fio.LoadStringW(chunk)
+        If chunk <> "#begin#" Then
+            Return chunk
         End If
 
         Dim rvalue = ""
-        fio.LoadStringW(strfrg)
-        While strfrg <> "#end#"
-            rvalue += strfrg
-            fio.LoadStringW(strfrg)
+        fio.LoadStringW(chunk)
+        While chunk <> "#end#"
+            rvalue += chunk
+            fio.LoadStringW(chunk)
         End While
 
         Return rvalue
