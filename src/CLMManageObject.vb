@@ -38,17 +38,17 @@ Public Class CLMManageObject
     Protected Overridable Sub WriteString(ByRef fio As KernFileIO.KernFileIO, value As String)
         Dim chunkSize As Integer = 4096
 
-        If value.Count = chunkSize Then
+        If value.Length = chunkSize Then
             fio.WriteString(value)
             Return
         End If
 
         fio.WriteString("#begin#")
         Dim pos As Integer = 0
-        While pos < value.Count
+        While pos < value.Length
             Dim chunkLength As Integer
-            If pos + chunkSize > value.Count Then
-                chunkLength = value.Count - pos
+            If pos + chunkSize > value.Length Then
+                chunkLength = value.Length - pos
             Else
                 chunkLength = chunkSize
             End If
@@ -213,7 +213,7 @@ Public Class CLMManageObject
 
     Public Overridable Function ExportCSSObject(fio As KernFileIO.KernFileIO, strCSSObj As String, strCSSFrame As String, userid As String, zindex As Integer, visible As Boolean, x As Integer, y As Integer, w As Integer, h As Integer) As Boolean
         fio.WriteString(strCSSObj)
-        If strCSSFrame.Count > 0 Then
+        If strCSSFrame.Length > 0 Then
             fio.WriteString(strCSSFrame)
         End If
 
@@ -225,7 +225,7 @@ Public Class CLMManageObject
     ''' userid.
     ''' </summary>
     Public Overridable Function ExportHTMLLayoutObjectPre(fio As KernFileIO.KernFileIO, strFrameStart As String, strFrameEnd As String, alt As String, userid As String, ByRef tab As Integer) As Boolean
-        If strFrameStart.Count > 0 Then
+        If strFrameStart.Length > 0 Then
             fio.WriteString("<div id='" & userid & "'>")
             fio.WriteString("  " & strFrameStart & vbCr & vbLf & "  " & strFrameEnd)
             fio.WriteString("</div>")
@@ -350,7 +350,7 @@ Public Class CLMManageObject
                 frm = frm.ActiveMdiChild
 
                 Dim l = frm.Controls.Find("panelPlay", True)
-                If l.Count <> 1 Then
+                If l.Length <> 1 Then
                     Return Nothing
                 End If
                 Return CType(l(0), Panel)
