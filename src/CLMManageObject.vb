@@ -622,8 +622,7 @@ Public Class CLMManageObject
 
         Try
             fio.LoadStringW(jsonString)
-            Dim jsonDataContent As LitJson.JsonData = New LitJson.JsonData
-            jsonDataContent = LitJson.JsonMapper.ToObject(jsonString)
+            Dim jsonDataContent As LitJson.JsonData = LitJson.JsonMapper.ToObject(jsonString)
 
             Me.ApplyPropertyBagToObject(jsonDataContent)
         Catch
@@ -664,7 +663,7 @@ Public Class CLMManageObject
             ' Branch 0 holds the link. The target is always set when that branch exists: "_blank"
             ' for a new page, "_self" otherwise. LinkTo is changed only when a URL was read.
             m_privateobjectwrp.GetBranch(0, linkBranch)
-            If linkBranch Is Nothing = False Then
+            If linkBranch IsNot Nothing Then
                 If Not cssURL Is "" AndAlso Not cssURL Is Nothing Then
                     Dim kernel As Object = Nothing
                     m_privateobjectwrp.getKernel(kernel)
