@@ -149,12 +149,12 @@ Public Class CLMManageObject
 
         Call GetPadding(pleft, ptop, pright, pbottom)
 
-        Dim rstrpaddingleft As String = ""
-        Dim rstrpaddingTop As String = ""
-        Dim rstrpaddingright As String = ""
-        Dim rstrpaddingbottom As String = ""
+        Dim rstrpaddingleft As String
+        Dim rstrpaddingtop As String
+        Dim rstrpaddingright As String
+        Dim rstrpaddingbottom As String
 
-        rstrpaddingTop = "padding-top:" & ptop & "px;"
+        rstrpaddingtop = "padding-top:" & ptop & "px;"
         rstrpaddingbottom = "padding-bottom:" & pbottom & "px;"
 
         ' In full width, left and right padding become percentages of the width plus both margins.
@@ -173,7 +173,7 @@ Public Class CLMManageObject
             rstrpaddingright = "padding-right:" & pright & "px;"
         End If
 
-        Return rstrpaddingleft & rstrpaddingTop & rstrpaddingright & rstrpaddingbottom
+        Return rstrpaddingleft & rstrpaddingtop & rstrpaddingright & rstrpaddingbottom
     End Function
 
     Public Enum FLOAT
